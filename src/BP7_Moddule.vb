@@ -235,7 +235,7 @@ Module BP7_Moddule
         CzytajSng = CSng(Txt) : Exit Function
 
 ToZero:
-        Dim TMsg As String : TMsg = "Some error " + CStr(Format(Err, ""))
+        Dim TMsg As String : TMsg = "Some error " + CStr(Format(Err.Number, ""))
         Xl = Err.Number
         Select Case Xl
             Case 13
