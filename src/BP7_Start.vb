@@ -29,9 +29,9 @@ Module BP7_Start
         FileClose(1)
 
         Dim L1, L2 As Single
-        If args.Length = 2 Then L1 = CzytajSng(args(0))
-        If WyjscieSng And args.Length = 2 Then L2 = CzytajSng(args(1))
-        If Not WyjscieSng Or args.Length <> 2 Then
+        WyjscieSng = False
+        If args.Length = 2 Then L1 = CzytajSng(args(0)) : If WyjscieSng Then L2 = CzytajSng(args(1))
+        If Not WyjscieSng Then
             Console.WriteLine("Usage: BP762 L1 L2   (the two spans in mm, e.g. 6000 4500)")
             Return 1
         End If
@@ -39,9 +39,8 @@ Module BP7_Start
         ' Month names by language (0 Polish, 1 English, 2 Russian) and the footer text.
         Dim Kultury() As String = {"pl-PL", "en-GB", "ru-RU"}
         For Jz As Integer = 0 To 2
-            For m As Integer = 1 To 12
-                M_ce(m, Jz) = New System.Globalization.CultureInfo(Kultury(Jz)).DateTimeFormat.MonthNames(m - 1)
-            Next m
+            Dim Miesiace() As String = New System.Globalization.CultureInfo(Kultury(Jz)).DateTimeFormat.MonthNames
+            For m As Integer = 1 To 12 : M_ce(m, Jz) = Miesiace(m - 1) : Next m
         Next Jz
         Nr_m_ca = Now.Month
         Msgtxt(24) = "PN-EN 1993-1-3:2010"
