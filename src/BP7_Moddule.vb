@@ -435,7 +435,7 @@ ToZero:
     ''' </summary>
     Public Sub Sprawdz_dlug()
         Kontynuacja = True
-        Dim Newz As Single
+        Dim Newz As Double
         Select Case Kod_przes
             Case 0 : Newz = 0.001
             Case 1 : Newz = 0.002
@@ -456,13 +456,13 @@ ToZero:
     End Sub
 
     ''' <summary>
-    ''' Takes the text before the first space of Ident and searches blaSty from 1 to nSty. On a
-    ''' match it sets po, fi and hbl from oSty. Otherwise it shows the message and leaves those
-    ''' ByRef arguments unchanged.
+    ''' Takes the text before the first space of Ident (all of it when it has none) and searches
+    ''' blaSty from 1 to nSty. On a match it sets po, fi and hbl from oSty. Otherwise it shows the
+    ''' message and leaves those ByRef arguments unchanged.
     ''' </summary>
     Public Sub Wyroznik(Ident As Object, ByRef po As Object, ByRef fi As Object, ByRef hbl As Object)
         Dim NA, TMsg As String
-        Dim LN As Integer = InStr(Ident, " ") - 1
+        Dim LN As Integer = InStr(Ident & " ", " ") - 1
         NA = Mid(Ident, 1, LN)
         Dim k As Integer
         For k = 1 To nSty

@@ -146,10 +146,10 @@ Public Class BP7_Tests
         Assert.Equal(Oczek, Mini_Z(hbl))
     End Sub
 
-    ' J7: over 14, not over, and an unlisted code.
+    ' J7: over 14, exactly 14, and an unlisted code.
     <Theory>
     <InlineData(2, 4680, False)>
-    <InlineData(0, 12000, True)>
+    <InlineData(0, 14000, True)>
     <InlineData(9, 100000, True)>
     Public Sub Sprawdz_dlug_stops_over_14(Kod As Integer, Dlug As Integer, Oczek As Boolean)
         Kod_przes = Kod : LKK = Dlug : Kontynuacja = Not Oczek
@@ -199,6 +199,10 @@ Public Class BP7_Tests
         Dim p, f, h As Single
         Wyroznik("B 0.75", p, f, h)
         Assert.Equal({1.0F, 2.0F, 3.0F}, {p, f, h})
+        ' An identifier with no space is the style's name itself.
+        oSty(1, 1) = 4 : oSty(2, 1) = 5 : oSty(3, 1) = 6
+        Wyroznik("A", p, f, h)
+        Assert.Equal({4.0F, 5.0F, 6.0F}, {p, f, h})
     End Sub
 
     ' J12, read back as the start reads it; the shipped file is put back.
