@@ -212,7 +212,7 @@ Module BP7_Moddule
         ' Error 13 (type mismatch) shows "Decimal Sign Error" and returns 0. Any other error shows
         ' its number. Both paths clear WyjscieSng.
         On Error GoTo ToZero
-        Dim Polozenie, St, Ile, Xl As Integer
+        Dim Polozenie, St, Ile As Integer
         Dim Neww, ws As String
         Neww = Format(1.2, "#.#")
         ' Polozenie is 0 when the culture writes a dot and 1 for anything else.
@@ -235,9 +235,8 @@ Module BP7_Moddule
         CzytajSng = CSng(Txt) : Exit Function
 
 ToZero:
-        Dim TMsg As String : TMsg = "Some error " + CStr(Format(Err.Number, ""))
-        Xl = Err.Number
-        Select Case Xl
+        Dim TMsg As String : TMsg = "Some error " + Format(Err.Number, "")
+        Select Case Err.Number
             Case 13
                 MsgBox("Decimal Sign Error", vbCritical, "Warning!") : CzytajSng = 0 : WyjscieSng = False : Exit Function
             Case Else
@@ -491,16 +490,16 @@ UwagaSty:
         Print(1, NaszFor(b, "##0.") & "   " & NaszFor(Z_Zak, "0.00") & "   b Z_Zak" + vbCrLf)
         Print(1, NaszFor(Obc_ob, "###0.00"), "Obci_obl" & vbCrLf)
         Print(1, NaszFor(Obc_ch, "###0.00"), "Obci_chr" & vbCrLf)
-        Print(1, Int(Ugie), "Ugie" & vbCrLf)
+        Print(1, Ugie, "Ugie" & vbCrLf)
         ' Pozytyw is stored as "1" or "0", each followed by its own label.
         If Pozytyw Then Print(1, "1", "Pozytyw" & vbCrLf) Else Print(1, "0", "Negatyw" & vbCrLf)
         Print(1, Nagl4 + Ctrl)
         Print(1, Nagl6 + Ctrl)
         Print(1, Fireyes, NaszFor(Firelim, "###0.0"), "Fire" + vbCrLf)
-        Print(1, Int(Wybr_bla_nr), Int(Wybr_t_nr), "Wybrana_blacha&grub" + vbCrLf)
-        Print(1, Int(StalW(1)), Int(StalW(2)), Int(StalW(3)), Int(StalW(4)), "Stal" + vbCrLf)
-        Print(1, Int(Uw_cwl), NaszFor(GammaCwla, "0.00"), "Ciezar_wla" + vbCrLf)
-        Print(1, Int(Norma), "Norma" & vbCrLf)
+        Print(1, Wybr_bla_nr, Wybr_t_nr, "Wybrana_blacha&grub" + vbCrLf)
+        Print(1, StalW(1), StalW(2), StalW(3), StalW(4), "Stal" + vbCrLf)
+        Print(1, Uw_cwl, NaszFor(GammaCwla, "0.00"), "Ciezar_wla" + vbCrLf)
+        Print(1, Norma, "Norma" & vbCrLf)
         FileClose(1)
     End Sub
 
