@@ -1,5 +1,5 @@
 ''' <summary>
-''' One test a job of BP7_Moddule (J1 to J12), one of the start, then the rules the jobs rest on.
+''' One test a job of BP7_Moddule, one of the start, then the rules the jobs rest on.
 ''' The module's state is global: run with -parallel none.
 ''' </summary>
 Public Class BP7_Tests
@@ -24,7 +24,7 @@ Public Class BP7_Tests
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Nazwa)
     End Sub
 
-    ' J1, with either decimal sign under a comma and a dot culture, and empty text.
+    ' With either decimal sign under a comma and a dot culture, and empty text.
     <Theory>
     <InlineData("pl-PL", "2.5", 2.5F, True)>
     <InlineData("pl-PL", "2,5", 2.5F, True)>
@@ -43,7 +43,6 @@ Public Class BP7_Tests
         End Try
     End Sub
 
-    ' J2
     <Fact>
     Public Sub NaszFor_writes_a_dot_under_a_comma_culture()
         Dim Stara = Threading.Thread.CurrentThread.CurrentCulture
@@ -55,7 +54,7 @@ Public Class BP7_Tests
         End Try
     End Sub
 
-    ' J3: both files get the header, BP1.wyd is closed and kan stays open on BP.wyd.
+    ' Both files get the header, BP1.wyd is closed and kan stays open on BP.wyd.
     <Fact>
     Public Sub Glowka_writes_the_header_to_both_files()
         JezykL = 2 : Jezyk = 0 : Nr_m_ca = 10 : M_ce(10, 0) = "październik" : Akty = 0
@@ -93,7 +92,6 @@ Public Class BP7_Tests
         Assert.Equal("3,145.,12.0,1,1.7,3.5,1.,0.,0,0,0,400,5", BP(BP.Length - 4))
     End Sub
 
-    ' J4
     <Fact>
     Public Sub IndexL_and_Wykladnik_lower_and_raise_a_small_text()
         Dim Linie = Zapis(Sub()
@@ -104,7 +102,7 @@ Public Class BP7_Tests
                       "3,,@-1.0,1,1.37,2.6,1.,0.,0,0,0,400,5", "2", "3,,@1.,1,0.5,2.6,1.,0.,0,0,0,400,5", " "}, Linie)
     End Sub
 
-    ' J5, with Norma 2010 and another; the frame spans Akty-4 to Akty+2.
+    ' With Norma 2010 and another; the frame spans Akty-4 to Akty+2.
     <Theory>
     <InlineData(2010, "Footer")>
     <InlineData(2023, "Footer & prPN-1993-1-3:2023")>
@@ -117,7 +115,6 @@ Public Class BP7_Tests
         Assert.Equal(104.0F, Akty)
     End Sub
 
-    ' J6
     <Fact>
     Public Sub Overlap_range_from_two_spans()
         Z_Zak = 0.1
@@ -146,7 +143,7 @@ Public Class BP7_Tests
         Assert.Equal(Oczek, Mini_Z(hbl))
     End Sub
 
-    ' J7: over 14, exactly 14, and an unlisted code.
+    ' Over 14, exactly 14, and an unlisted code.
     <Theory>
     <InlineData(2, 4680, False)>
     <InlineData(0, 14000, True)>
@@ -157,7 +154,6 @@ Public Class BP7_Tests
         Assert.Equal(Oczek, Kontynuacja)
     End Sub
 
-    ' J8
     <Fact>
     Public Sub Przewin_skips_lines_of_file_1()
         Dim Plik As String = IO.Path.Combine(Folder, "przewin.txt")
@@ -168,7 +164,7 @@ Public Class BP7_Tests
         FileClose(1)
     End Sub
 
-    ' J9: two reads stack after wsz_bla, each counting its own entries; empty fields are skipped.
+    ' Two reads stack after wsz_bla, each counting its own entries; empty fields are skipped.
     <Fact>
     Public Sub Czytaj_bl_stacks_catalogues()
         IO.File.WriteAllText(IO.Path.Combine(Folder, "Baza", "test.txt"), "A 1,,B 2" + vbCrLf + "C 3" + vbCrLf)
@@ -181,7 +177,6 @@ Public Class BP7_Tests
         Assert.Equal({"A 1", "B 2", "C 3", "A 1", "B 2", "C 3"}, blstl.Skip(1).Take(6))
     End Sub
 
-    ' J10
     <Fact>
     Public Sub Czytaj_blSty_reads_the_style_table_anew()
         nSty = 7
@@ -191,7 +186,6 @@ Public Class BP7_Tests
         Assert.Equal({45.0F, 72.0F, 85.0F}, {oSty(1, 2), oSty(2, 2), oSty(3, 2)})
     End Sub
 
-    ' J11
     <Fact>
     Public Sub Wyroznik_gives_the_numbers_of_the_sheets_style()
         nSty = 2 : blaSty(1) = "A" : blaSty(2) = "B"
@@ -205,7 +199,7 @@ Public Class BP7_Tests
         Assert.Equal({4.0F, 5.0F, 6.0F}, {p, f, h})
     End Sub
 
-    ' J12, read back as the start reads it; the shipped file is put back.
+    ' Read back as the start reads it; the shipped file is put back.
     <Fact>
     Public Sub Zapisz_B7cfg_writes_labelled_records()
         Dim Plik As String = IO.Path.Combine(Folder, "Configs", "BP7.cfg")
